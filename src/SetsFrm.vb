@@ -106,7 +106,7 @@ Public Class SetsFrm
         casArrayMemory = GET_MSX_MEMORY_16(63172)   'X 부터
         casEndMemory = GET_MSX_MEMORY_16(63174)     'Y 부터
 
-        Dim Fs As New System.IO.FileStream(files, IO.FileMode.Create)
+        Dim Fs As New System.IO.FileStream(files, System.IO.FileMode.Create)
         binWriter = New BinaryWriter(Fs)
 
         binWriter.BaseStream.WriteByte(giGetLngToIntL(casStartMemory)) : binWriter.BaseStream.WriteByte(giGetLngToIntH(casStartMemory))
@@ -155,7 +155,7 @@ Public Class SetsFrm
             Cursor = Cursors.WaitCursor
             CasEnterCmd.Enabled = False
 
-            Dim files As New System.IO.FileStream(workFiles, IO.FileMode.Open)
+            Dim files As New System.IO.FileStream(workFiles, System.IO.FileMode.Open)
 
             Dim Binread As System.IO.BinaryReader
             Binread = New System.IO.BinaryReader(files)
@@ -230,7 +230,7 @@ Public Class SetsFrm
         ' A file over 32768 bytes sets Gi_Big32K_ROM, which turns off the relocation check below.
         If fileSize > 32768 Then Gi_Big32K_ROM = 1
 
-        Dim Fs As New System.IO.FileStream(workFiles, IO.FileMode.Open)
+        Dim Fs As New System.IO.FileStream(workFiles, System.IO.FileMode.Open)
 
         m = &H4000
         readAsByte = New System.IO.BinaryReader(Fs)

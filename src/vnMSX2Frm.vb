@@ -112,13 +112,16 @@ Public Class vnMSX2Frm
             If Gi_MSX_Execute = 0 Then Exit Do
             If Gi_Z80A_EI_Chk > 0 Then
                 Gi_Z80A_EI_Chk -= 1
-            ElseIf Z80A_REG_IFF1 = 1 And Z80A_INT_MODE = 1 And Gi_MSX_Timer_60_INT = 1 Then
+            ElseIf Z80A_REG_IFF1 = 1 And Z80A_INT_MODE <= 1 And Gi_MSX_Timer_60_INT = 1 Then
+                ' In mode 0 the MSX bus reads FFh, RST 38h, so it is taken as mode 1 is.
                 Z80A_HALT = 1
                 ' With InterruptDup at 0, a new interrupt waits until the previous one has
                 ' returned.
                 If Gi_MSX_InterruptDup = 1 Or Gi_MSX_Interrupt = 0 Then
                     Gi_MSX_Interrupt = 1
                     Gi_MSX_Timer_60_INT = 0
+                    ' The VDP's F flag goes with the interrupt: the BIOS handler reads it from S#0.
+                    MSX_VDT_ST_REG_FF = 1
                     Dim z80a_nop2 As Integer = 1
                     ' The return address is pushed and execution jumps to the mode 1 vector at
                     ' &H38.

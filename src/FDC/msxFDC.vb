@@ -380,7 +380,7 @@ aaa:
         For iBun = 0 To &HFFFF
             MSX_TAPE_Buffer(iBun) = 0
         Next
-        objFileRead = New System.IO.FileStream(Gs_CAS_FILE, IO.FileMode.Open)
+        objFileRead = New System.IO.FileStream(Gs_CAS_FILE, System.IO.FileMode.Open)
         objBinaryRead = New System.IO.BinaryReader(objFileRead)
         iBun = 0
         Do While 1 = 1
@@ -424,7 +424,7 @@ aaa:
         End If
         sTemp = fsCasFile & sTemp & ".CAS"
         ' FileMode.Create overwrites an existing file of the same name.
-        objFileWrite = New System.IO.FileStream(sTemp, IO.FileMode.Create)
+        objFileWrite = New System.IO.FileStream(sTemp, System.IO.FileMode.Create)
         objBinaryWrite = New System.IO.BinaryWriter(objFileWrite)
 
         For iLine = 0 To Gi_MSX_TAPE_Count - 1
@@ -489,10 +489,10 @@ aaa:
 
         iBun = iLba
         iSeek = iBun * 512
-        objFileRead = New System.IO.FileStream(sDisk, IO.FileMode.Open)
+        objFileRead = New System.IO.FileStream(sDisk, System.IO.FileMode.Open)
         objBinaryRead = New System.IO.BinaryReader(objFileRead)
         For iLoop = 0 To 511
-            objBinaryRead.BaseStream.Seek(iSeek, IO.SeekOrigin.Begin)
+            objBinaryRead.BaseStream.Seek(iSeek, System.IO.SeekOrigin.Begin)
             iSeek += 1
             ' ReadByte returns -1 past the end of the stream, so a short image leaves -1 in
             ' dskBuffer.
@@ -517,11 +517,11 @@ aaa:
 
         iBun = iLba
         iSeek = iBun * 512
-        objFileWrite = New System.IO.FileStream(sDisk, IO.FileMode.Open)
+        objFileWrite = New System.IO.FileStream(sDisk, System.IO.FileMode.Open)
         objBinaryWrite = New System.IO.BinaryWriter(objFileWrite)
         ' Writing past the end of the file extends it.
         For iLoop = 0 To 511
-            objBinaryWrite.BaseStream.Seek(iSeek, IO.SeekOrigin.Begin)
+            objBinaryWrite.BaseStream.Seek(iSeek, System.IO.SeekOrigin.Begin)
             iSeek += 1
             objBinaryWrite.BaseStream.WriteByte(dskBuffer(iLoop))
         Next

@@ -15,13 +15,13 @@ Module basFunction
 
         ' Unlike giVal, non-numeric text throws here rather than returning 0, and fractions round
         ' down, so "-1.5" gives -2.
-        a = Int(V)
+        a = Conversion.Int(V)
         giInt = a
     End Function
     Function goInt(ByVal V As String) As Integer
         Dim a As Integer
 
-        a = Int(V)
+        a = Conversion.Int(V)
         goInt = a
     End Function
     Function gsCStr(ByVal V As Integer, ByVal iSize As Integer) As String

@@ -7,7 +7,7 @@ Module msxVDT_OUT
     ''' Only the header is passed, by reference, because BI_RGB needs no colour entries. lpBits is
     ''' marshalled from an Integer buffer, one pixel per element.
     ''' </summary>
-    Private Declare Function StretchDIBits Lib "gdi32.dll" (ByVal hdc As Integer, ByVal XDest As Integer, ByVal YDest As Integer, ByVal nDestWidth As Integer, ByVal nDestHeight As Integer, ByVal XSrc As Integer, ByVal YSrc As Integer, ByVal nSrcWidth As Integer, ByVal nSrcHeight As Integer, ByVal lpBits() As Integer, ByRef lpBitsInfo As BITMAPINFOHEADER, ByVal iUsage As Integer, ByVal dwRop As Integer) As Integer
+    Private Declare Function StretchDIBits Lib "gdi32.dll" (ByVal hdc As IntPtr, ByVal XDest As Integer, ByVal YDest As Integer, ByVal nDestWidth As Integer, ByVal nDestHeight As Integer, ByVal XSrc As Integer, ByVal YSrc As Integer, ByVal nSrcWidth As Integer, ByVal nSrcHeight As Integer, ByVal lpBits() As Integer, ByRef lpBitsInfo As BITMAPINFOHEADER, ByVal iUsage As Integer, ByVal dwRop As Integer) As Integer
 
     Private Structure BITMAPINFOHEADER
         Dim biSize As Integer

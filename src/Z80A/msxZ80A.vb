@@ -150,7 +150,7 @@ Namespace Z80A
         ''' <param name="iSz">Size</param>
         ''' <param name="iSz0">Size 0</param>
         ''' <remarks>Z80A自動位置をとる負担を下げる</remarks>
-        Public Sub EXEC_Z80A_ADD_PC(ByVal iSz As Integer, ByVal iSz0 As Integer)
+        Public Sub EXEC_Z80A_ADD_PC(Optional ByVal iSz As Integer = 0, Optional ByVal iSz0 As Integer = 0)
             ' PC wraps at 16 bits. For example, &HFFFF + 2 gives &H0001.
             Z80A_REG_PC = ((Z80A_REG_PC + iSz) And &HFFFF)
             ' When iSz is 0, PC does not move but the clock still advances by iSz0.
@@ -688,7 +688,7 @@ Namespace Z80A
         ''' <param name="Reg16">値結果</param>
         ''' <param name="iCv">C flag {0:off/1:on}</param>
         ''' <remarks></remarks>
-        Public Sub gt_ADD_16TO16(ByVal oVal1 As Integer, ByVal oVal2 As Integer, ByRef Reg16 As Integer, ByVal iCv As Integer)
+        Public Sub gt_ADD_16TO16(ByVal oVal1 As Integer, ByVal oVal2 As Integer, ByRef Reg16 As Integer, Optional ByVal iCv As Integer = 0)
             ft_ADD_16TO16(oVal1, oVal2, Reg16, iCv)
         End Sub
         ''' <summary>
@@ -805,7 +805,7 @@ Namespace Z80A
         ''' <param name="Reg8">値結果</param>
         ''' <param name="iCv">C flag {0:off/1:on}</param>
         ''' <remarks></remarks>
-        Public Sub gt_ADD_8TO8(ByVal iVal1 As Integer, ByVal iVal2 As Integer, ByRef Reg8 As Integer, ByVal iCv As Integer)
+        Public Sub gt_ADD_8TO8(ByVal iVal1 As Integer, ByVal iVal2 As Integer, ByRef Reg8 As Integer, Optional ByVal iCv As Integer = 0)
             Dim oResult As Integer
             Dim iCf As Integer
 
@@ -827,7 +827,7 @@ Namespace Z80A
         ''' <param name="Reg8">値結果</param>
         ''' <param name="iCv">C flag {0:off/1:on}</param>
         ''' <remarks></remarks>
-        Public Sub gt_SUB_8TO8(ByVal iVal1 As Integer, ByVal iVal2 As Integer, ByRef Reg8 As Integer, ByVal iCv As Integer)
+        Public Sub gt_SUB_8TO8(ByVal iVal1 As Integer, ByVal iVal2 As Integer, ByRef Reg8 As Integer, Optional ByVal iCv As Integer = 0)
             Dim oResult As Integer
             Dim iCf As Integer
 

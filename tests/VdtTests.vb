@@ -1,0 +1,145 @@
+Imports vnMSX2.VDT.msxVDT
+
+''' <summary>The VDP through the ports 98h-9Bh, as msxIO joins them.</summary>
+Public Class VdtTests
+    <Fact>
+    Public Sub RegisterWritesChangeTheScreenMode()
+        StartMachine(1)
+        Assert.Equal(1, Gi_MSX_SCREEN_MODE)
+        VdpRegister(1, &H50)
+        Assert.Equal(0, Gi_MSX_SCREEN_MODE)
+        Assert.Equal(1, MSX_VDT_REG_ON)
+        VdpRegister(0, &H4)
+        Assert.Equal(10, Gi_MSX_SCREEN_MODE)
+        VdpRegister(1, &H40)
+        VdpRegister(0, &HE)
+        Assert.Equal(8, Gi_MSX_SCREEN_MODE)
+        ' Screen 8 shows 64 KB pages: R2 bit 5 picks page 1.
+        VdpRegister(2, &H3F)
+        Assert.Equal(1, Gi_MSX_Graphic_Page)
+        VdpRegister(9, &H80)
+        Assert.Equal(1, MSX_VDT_REG_LN)
+    End Sub
+
+    <Fact>
+    Public Sub Msx1HasNoMsx2Modes()
+        StartMachine(0)
+        VdpRegister(1, &H40)
+        VdpRegister(0, &HE)
+        Assert.Equal(2, Gi_MSX_SCREEN_MODE)
+    End Sub
+
+    <Fact>
+    Public Sub VramIsWrittenAndReadThroughPort98()
+        StartMachine(1)
+        ' Address 1234h in bank 5 (R14), set for writing.
+        VdpRegister(14, 5)
+        PortOut(&H99, &H34, &H52)
+        PortOut(&H98, &H11, &H22)
+        Assert.Equal(&H11, MSX_VRAM(&H15234))
+        PortOut(&H99, &H34, &H12)
+        Assert.Equal(&H11, PortIn(&H98))
+        Assert.Equal(&H22, PortIn(&H98))
+    End Sub
+
+    <Fact>
+    Public Sub PaletteWritesThroughPort9A()
+        StartMachine(1)
+        VdpRegister(16, 3)
+        ' Red 7, blue 2, then green 5.
+        PortOut(&H9A, &H72, &H5)
+        Assert.Equal(FN.basFunction.goRGB(252, 180, 72), Go_MSX_Color(3))
+        Assert.Equal(System.Drawing.Color.FromArgb(252, 180, 72), Gc_MSX_Color_RGB(3))
+        Assert.Equal(4, MSX_VDT_REG(16))
+    End Sub
+
+    ''' <summary>Writes R32-R46 through port 9Bh with R17 auto-incrementing from 32.</summary>
+    Private Sub Command(ByVal iSX As Integer, ByVal iSY As Integer, ByVal iDX As Integer, ByVal iDY As Integer,
+                        ByVal iNX As Integer, ByVal iNY As Integer, ByVal iClr As Integer, ByVal iArg As Integer, ByVal iCmd As Integer)
+        VdpRegister(17, 32)
+        PortOut(&H9B, iSX And &HFF, iSX >> 8, iSY And &HFF, iSY >> 8, iDX And &HFF, iDX >> 8, iDY And &HFF, iDY >> 8,
+                iNX And &HFF, iNX >> 8, iNY And &HFF, iNY >> 8, iClr, iArg, iCmd)
+    End Sub
+
+    Private Sub Screen5()
+        StartMachine(1)
+        VdpRegister(1, &H40)
+        VdpRegister(0, &H6)
+    End Sub
+
+    <Fact>
+    Public Sub LmmvFillsTheRectangleAndMovesDY()
+        Screen5()
+        Command(0, 0, 2, 3, 4, 2, 5, 0, &H80)
+        ' Screen 5: 128 bytes a row, two pixels a byte; x 2-5 are bytes 1 and 2.
+        For iRow As Integer = 3 To 4
+            Assert.Equal(0, MSX_VRAM(iRow * 128))
+            Assert.Equal(&H55, MSX_VRAM(iRow * 128 + 1))
+            Assert.Equal(&H55, MSX_VRAM(iRow * 128 + 2))
+            Assert.Equal(0, MSX_VRAM(iRow * 128 + 3))
+        Next
+        Assert.Equal(0, MSX_VRAM(5 * 128 + 1))
+        Assert.Equal(5, MSX_VDT_REG(38))
+        Assert.Equal(0, MSX_VDT_REG(42))
+    End Sub
+
+    <Fact>
+    Public Sub HmmcTakesItsBytesThroughR44()
+        Screen5()
+        ' 4 x 2 pixels are 4 bytes: the first is in CLR, the others follow through R44.
+        Command(0, 0, 0, 10, 4, 2, &H12, 0, &HF0)
+        Assert.Equal(&H81, PortStatus(2) And &H81)
+        VdpRegister(17, &H80 Or 44)
+        PortOut(&H9B, &H34, &H56)
+        Assert.Equal(0, MSX_VRAM(10 * 128))
+        PortOut(&H9B, &H78)
+        Assert.Equal(0, PortStatus(2) And &H81)
+        Assert.Equal(&H12, MSX_VRAM(10 * 128))
+        Assert.Equal(&H34, MSX_VRAM(10 * 128 + 1))
+        Assert.Equal(&H56, MSX_VRAM(11 * 128))
+        Assert.Equal(&H78, MSX_VRAM(11 * 128 + 1))
+    End Sub
+
+    <Fact>
+    Public Sub PointAndLmcmReadBackThroughS7()
+        Screen5()
+        Command(0, 0, 7, 20, 0, 0, 9, 0, &H50)
+        Command(7, 20, 0, 0, 0, 0, 0, 0, &H40)
+        Assert.Equal(9, PortStatus(7))
+        ' LMCM of the two pixels x 6-7: 0 then 9, one for each S#7 read, with CE until the last.
+        Command(6, 20, 0, 0, 2, 1, 0, 0, &HA0)
+        Assert.Equal(1, PortStatus(2) And 1)
+        Assert.Equal(0, PortStatus(7))
+        Assert.Equal(9, PortStatus(7))
+        Assert.Equal(0, PortStatus(2) And 1)
+    End Sub
+
+    <Fact>
+    Public Sub SrchFindsTheColourAndReportsItsX()
+        Screen5()
+        Command(0, 0, 40, 30, 0, 0, 3, 0, &H50)
+        Command(10, 30, 0, 0, 0, 0, 3, 0, &H60)
+        Assert.Equal(&H10, PortStatus(2) And &H10)
+        Assert.Equal(40, PortStatus(8))
+        Assert.Equal(&HFE, PortStatus(9))
+    End Sub
+
+    Private Function PortStatus(ByVal iReg As Integer) As Integer
+        VdpRegister(15, iReg)
+        Return PortIn(&H99)
+    End Function
+
+    <Fact>
+    Public Sub StatusFlagFReadsOncePerInterrupt()
+        StartMachine(0)
+        Assert.Equal(0, PortIn(&H99) And &H80)
+        RaiseInterrupt()
+        Assert.Equal(&H80, PortIn(&H99) And &H80)
+        Assert.Equal(0, PortIn(&H99) And &H80)
+        ' The VDT_ST_FF setting reports F on every read.
+        MSX.msxMSX.Gi_MSX_VDT_ST_FF = 1
+        Assert.Equal(&H80, PortIn(&H99) And &H80)
+        Assert.Equal(&H80, PortIn(&H99) And &H80)
+        MSX.msxMSX.Gi_MSX_VDT_ST_FF = 0
+    End Sub
+End Class

@@ -100,7 +100,7 @@ Module msxVDT
         Go_MSX_VDT_CMD_REG_SX = 0 : Go_MSX_VDT_CMD_REG_SY = 0 : Go_MSX_VDT_CMD_REG_DX = 0 : Go_MSX_VDT_CMD_REG_DY = 0
         Go_MSX_VDT_CMD_REG_NX = 0 : Go_MSX_VDT_CMD_REG_NY = 0 : Go_MSX_VDT_CMD_REG_Mjg = 0 : Go_MSX_VDT_CMD_REG_Min = 0
         Gi_MSX_VDT_CMD_REG_Color = 0
-        MSX_VDT_CMD_REG_45_DECODE()
+        MSX_VDT_CMD_REG45_SET()
         MSX_VDT_CMD_REG_CMD = 0 : MSX_VDT_CMD_REG_LO = 0
 
         ' The flags, the mode and the page follow from the cleared registers.
@@ -321,9 +321,6 @@ Module msxVDT
         End If
     End Sub
     Public Sub MSX_VDT_CMD_REG45_SET()
-        MSX_VDT_CMD_REG_45_DECODE()
-    End Sub
-    Private Sub MSX_VDT_CMD_REG_45_DECODE()
         Dim iR45 As Integer = MSX_VDT_REG(45)
         MSX_VDT_CMD_REG_MAJ = iR45 And 1
         MSX_VDT_CMD_REG_EQ = (iR45 >> 1) And 1
@@ -413,7 +410,7 @@ Module msxVDT
 
     ''' <summary>
     ''' Dots a row: NX, where 0 means 512, cut at the screen edge from the start X in the DIX
-    ''' direction (SX for LMCM, DX and SX for HMMM and LMMM, DX otherwise).
+    ''' direction (SX for LMCM, DX and SX for the copies, DX otherwise).
     ''' </summary>
     Public Function GET_VDT_CMD_REG_NX() As Integer
         Dim iWidth As Integer = IIf(Gi_MSX_SCREEN_MODE = 6 Or Gi_MSX_SCREEN_MODE = 7, 512, 256)
@@ -432,9 +429,10 @@ Module msxVDT
     End Function
     Private Function fi_CMD_Clip(ByVal iCount As Integer, ByVal iSize As Integer, ByVal iDst As Integer, ByVal iSrc As Integer, ByVal iDir As Integer) As Integer
         Dim iCmd As Integer = MSX_VDT_CMD_REG_CMD
-        ' LMCM reads from the source only, HMMM and LMMM use both; the rest write to the destination.
+        ' LMCM reads from the source only, LMMM, HMMM and YMMM use both; the rest write to the
+        ' destination.
         If iCmd <> 10 Then iCount = fi_CMD_Room(iCount, iSize, iDst, iDir)
-        If iCmd = 9 Or iCmd = 10 Or iCmd = 13 Then iCount = fi_CMD_Room(iCount, iSize, iSrc, iDir)
+        If iCmd = 9 Or iCmd = 10 Or iCmd = 13 Or iCmd = 14 Then iCount = fi_CMD_Room(iCount, iSize, iSrc, iDir)
         Return iCount
     End Function
     Private Function fi_CMD_Room(ByVal iCount As Integer, ByVal iSize As Integer, ByVal iStart As Integer, ByVal iDir As Integer) As Integer

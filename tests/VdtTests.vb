@@ -142,4 +142,75 @@ Public Class VdtTests
         Assert.Equal(&H80, PortIn(&H99) And &H80)
         MSX.msxMSX.Gi_MSX_VDT_ST_FF = 0
     End Sub
+
+    <Fact>
+    Public Sub LmmmInScreen6CopiesTheBlockWhole()
+        StartMachine(1)
+        VdpRegister(1, &H40)
+        VdpRegister(0, &H8)
+        Assert.Equal(6, Gi_MSX_SCREEN_MODE)
+        ' Screen 6: 128 bytes a row, four 2-bit pixels a byte. The source is 64 x 16 of colour 3.
+        For iRow As Integer = 0 To 15
+            For iByte As Integer = 0 To 15
+                MSX_VRAM(iRow * 128 + iByte) = &HFF
+            Next
+        Next
+        ' The pixels x 100-101 beside the copy at x 102 hold 2 and 1.
+        MSX_VRAM(50 * 128 + 25) = &H90
+        Command(0, 0, 102, 50, 64, 16, 0, 0, &H90)
+        For iRow As Integer = 50 To 65
+            Assert.Equal(0, MSX_VRAM(iRow * 128 + 24))
+            Assert.Equal(If(iRow = 50, &H9F, &HF), MSX_VRAM(iRow * 128 + 25))
+            For iByte As Integer = 26 To 40
+                Assert.Equal(&HFF, MSX_VRAM(iRow * 128 + iByte))
+            Next
+            Assert.Equal(&HF0, MSX_VRAM(iRow * 128 + 41))
+            Assert.Equal(0, MSX_VRAM(iRow * 128 + 42))
+        Next
+        Assert.Equal(0, MSX_VRAM(66 * 128 + 26))
+    End Sub
+
+    <Fact>
+    Public Sub Screen3DrawsItsBlocksFromThePatternBase()
+        StartMachine(1)
+        ' Screen 3, names at 1800h, patterns at 0800h (R4 = 1), sprites ended at 1B00h.
+        VdpRegister(1, &H48)
+        VdpRegister(2, &H6)
+        VdpRegister(4, &H1)
+        VdpRegister(5, &H36)
+        MSX_VRAM(&H1B00) = &HD0
+        ' Cell 0 (name 0, pattern row 0): blocks 4 and 10 above, 6 and 13 below.
+        MSX_VRAM(&H800) = &H4A
+        MSX_VRAM(&H801) = &H6D
+        VDTOUT.msxVDT_OUT.MSX_SCREEN_3_DISP()
+        Dim iBuf() As Integer = VDTOUT.msxVDT_OUT.vdtBuffer32
+        Assert.Equal(Go_MSX_Color(4), iBuf(0))
+        Assert.Equal(Go_MSX_Color(10), iBuf(3 * 256 + 7))
+        Assert.Equal(Go_MSX_Color(6), iBuf(4 * 256 + 3))
+        Assert.Equal(Go_MSX_Color(13), iBuf(7 * 256 + 4))
+    End Sub
+
+    <Fact>
+    Public Sub SpritesInScreens6And7LandInTheShownBuffer()
+        StartMachine(1)
+        ' Screen 7, 192 lines; sprite attributes at FA00h, colours 200h below, patterns at F000h.
+        VdpRegister(1, &H40)
+        VdpRegister(0, &HA)
+        Assert.Equal(7, Gi_MSX_SCREEN_MODE)
+        VdpRegister(5, &HF7)
+        VdpRegister(11, &H1)
+        VdpRegister(6, &H1E)
+        ' Sprite 0 at y 10 (drawn from line 11), x 20, pattern 0: its top row is one pixel.
+        MSX_VRAM(&HFA00) = 10 : MSX_VRAM(&HFA01) = 20 : MSX_VRAM(&HFA02) = 0
+        MSX_VRAM(&HFA04) = 216
+        MSX_VRAM(&HF000) = &H80
+        MSX_VRAM(&HF800) = 9
+        Array.Clear(VDTOUT.msxVDT_OUT.vdtBuffer64, 0, VDTOUT.msxVDT_OUT.vdtBuffer64.Length)
+        VDTSPR.msxVDT_SPRITE.MSX_SPRITE_2_DISP(0)
+        ' A sprite pixel is two pixels of the 512-pixel line.
+        Dim iAt As Integer = 11 * 512 + 40
+        Assert.Equal(Go_MSX_Color(9), VDTOUT.msxVDT_OUT.vdtBuffer64(iAt))
+        Assert.Equal(Go_MSX_Color(9), VDTOUT.msxVDT_OUT.vdtBuffer64(iAt + 1))
+        Assert.Equal(1, VDTOUT.msxVDT_OUT.vdtBuffer64.Count(Function(c) c <> 0) \ 2)
+    End Sub
 End Class

@@ -715,21 +715,21 @@ Namespace VDTCMD
             mDX1 = Gi_Col_Pos4(Dx)
             mJ3 = Go_M_Table128(Dy) + Gi_D_Table4(Dx)
             mD0 = MSX_VRAM(mJ)
-            If mI = 0 Then mJ0 = Gi_D_Table64((mD0 >> 6))
-            If mI = 1 Then mJ0 = Gi_D_Table16((mD0 And &H3F) >> 4)
-            If mI = 2 Then mJ0 = Gi_D_Table4((mD0 And &HF) >> 2)
+            If mI = 0 Then mJ0 = Gi_D_Table64(mD0)
+            If mI = 1 Then mJ0 = Gi_D_Table16(mD0 And &H3F)
+            If mI = 2 Then mJ0 = Gi_D_Table4(mD0 And &HF)
             If mI = 3 Then mJ0 = mD0 And &H3
             mD1 = MSX_VRAM(mJ3)
-            If mDX1 = 0 Then mJ2 = Gi_D_Table64((mD1 >> 6))
-            If mDX1 = 1 Then mJ2 = Gi_D_Table16((mD1 And &H3F) >> 4)
-            If mDX1 = 2 Then mJ2 = Gi_D_Table4((mD1 And &HF) >> 2)
+            If mDX1 = 0 Then mJ2 = Gi_D_Table64(mD1)
+            If mDX1 = 1 Then mJ2 = Gi_D_Table16(mD1 And &H3F)
+            If mDX1 = 2 Then mJ2 = Gi_D_Table4(mD1 And &HF)
             If mDX1 = 3 Then mJ2 = mD1 And &H3
             mD2 = fi_MSX_VDT_CMD_LO(mJ0, mJ2) And &H3
             '
-            If mDX1 = 0 Then MSX_VRAM(mJ3) = ((mD1 And &H3F) And &HF0) Or (mD2 << 6)
-            If mDX1 = 1 Then MSX_VRAM(mJ3) = ((mD1 And &HCF) And &HF0) Or (mD2 << 4)
-            If mDX1 = 2 Then MSX_VRAM(mJ3) = ((mD1 And &HF3) And &HF0) Or (mD2 << 2)
-            If mDX1 = 3 Then MSX_VRAM(mJ3) = ((mD1 And &HFC) And &HF0) Or mD2
+            If mDX1 = 0 Then MSX_VRAM(mJ3) = (mD1 And &H3F) Or (mD2 << 6)
+            If mDX1 = 1 Then MSX_VRAM(mJ3) = (mD1 And &HCF) Or (mD2 << 4)
+            If mDX1 = 2 Then MSX_VRAM(mJ3) = (mD1 And &HF3) Or (mD2 << 2)
+            If mDX1 = 3 Then MSX_VRAM(mJ3) = (mD1 And &HFC) Or mD2
         End Sub
         Public Sub MSX_VDT_CMD_REG46_LMMM_7(ByVal Sx As Integer, ByVal Sy As Integer, ByVal Dx As Integer, ByVal Dy As Integer)
             Dim mI, mJ, mD0, mD1 As Integer

@@ -827,14 +827,14 @@ Module msxVDT_OUT
                 P = vnMSX2.TBL.msxTBL.Gi_M_Table2(I Mod 4)
                 Q = vnMSX2.TBL.msxTBL.Gi_M_Table2(Q)
                 I = vnMSX2.TBL.msxTBL.Gi_M_Table2(I)
-                X = vnMSX2.VDT.msxVDT.MSX_VRAM(vnMSX2.VDT.msxVDT.Go_MSX_SCR_FONT_ADDR + MSX_VRAM_FONT + P)
+                X = vnMSX2.VDT.msxVDT.MSX_VRAM(MSX_VRAM_FONT + P)
                 ' The high nibble gives the left block and the low nibble the right block. The
                 ' second byte read gives the lower pair.
                 R = vnMSX2.TBL.msxTBL.Gi_D_Table16(X And &HF0)
                 C = X And &HF
                 ft_MSX_SCREEN_3_PSet(Q + 0, I + 0, vnMSX2.VDT.msxVDT.Go_MSX_Color(R))
                 ft_MSX_SCREEN_3_PSet(Q + 1, I + 0, vnMSX2.VDT.msxVDT.Go_MSX_Color(C))
-                X = vnMSX2.VDT.msxVDT.MSX_VRAM(vnMSX2.VDT.msxVDT.Go_MSX_SCR_FONT_ADDR + MSX_VRAM_FONT + P + 1)
+                X = vnMSX2.VDT.msxVDT.MSX_VRAM(MSX_VRAM_FONT + P + 1)
                 R = vnMSX2.TBL.msxTBL.Gi_D_Table16(X And &HF0)
                 C = X And &HF
                 ft_MSX_SCREEN_3_PSet(Q + 0, I + 1, vnMSX2.VDT.msxVDT.Go_MSX_Color(R))

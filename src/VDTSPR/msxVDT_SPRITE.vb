@@ -502,8 +502,8 @@ Module msxVDT_SPRITE
                 End If
             End If
 
-            ' Modes 6 and 7 write each sprite pixel into two consecutive entries of the 80-column
-            ' buffers.
+            ' Modes 6 and 7 write each sprite pixel into two consecutive entries of the 512-pixel
+            ' buffers, at twice its place.
             If VDT.msxVDT.Gi_MSX_SCREEN_MODE = 6 Or VDT.msxVDT.Gi_MSX_SCREEN_MODE = 7 Then
                 W_Num = 0
 
@@ -512,11 +512,12 @@ Module msxVDT_SPRITE
                     For J = 0 To 49151  '256 * 192 - 1
                         If VDTOUT.msxVDT_OUT.vdtBufferSpr2(J) >= 0 Then
                             tp = VDT.msxVDT.Go_MSX_Color(VDTOUT.msxVDT_OUT.vdtBufferSpr2(J))
-                            VDTOUT.msxVDT_OUT.vdtBuffer80(W_Num) = tp
+                            W_Num = J * 2
+                            VDTOUT.msxVDT_OUT.vdtBuffer64(W_Num) = tp
 
                             W_Num = W_Num + 1
 
-                            VDTOUT.msxVDT_OUT.vdtBuffer80(W_Num) = tp
+                            VDTOUT.msxVDT_OUT.vdtBuffer64(W_Num) = tp
                         End If
                     Next J
                 Else
@@ -524,11 +525,12 @@ Module msxVDT_SPRITE
                     For J = 0 To 54271  '256 * 212 - 1
                         If VDTOUT.msxVDT_OUT.vdtBufferSpr2(J) >= 0 Then
                             tp = VDT.msxVDT.Go_MSX_Color(VDTOUT.msxVDT_OUT.vdtBufferSpr2(J))
-                            VDTOUT.msxVDT_OUT.vdtBuffer80p(W_Num) = tp
+                            W_Num = J * 2
+                            VDTOUT.msxVDT_OUT.vdtBuffer64p(W_Num) = tp
 
                             W_Num = W_Num + 1
 
-                            VDTOUT.msxVDT_OUT.vdtBuffer80p(W_Num) = tp
+                            VDTOUT.msxVDT_OUT.vdtBuffer64p(W_Num) = tp
                         End If
                     Next J
                 End If

@@ -517,10 +517,11 @@ Module msxSaveLoad
         bw.Write(Intrim_Save_Byte)
         '  == Long Go_MSX_VRAM_ADDRESS Address 000000h to 00FFFFh */
         gtMoveLngToIntHL(Go_MSX_VRAM_ADDRESS, GLNG_To_Int_High, GLNG_To_Int_Low)
-        ' Only two bytes of Go_MSX_VRAM_ADDRESS are stored, at offsets 8913382-8913383.
+        ' Only the low two bytes of Go_MSX_VRAM_ADDRESS are stored, at offsets 8913382-8913383;
+        ' its bit 16 is R14's bit 2, which the load takes from the registers.
         Intrim_Save_Byte = CByte(GLNG_To_Int_Low)
         bw.Write(Intrim_Save_Byte)
-        Intrim_Save_Byte = CByte(GLNG_To_Int_High)
+        Intrim_Save_Byte = CByte(GLNG_To_Int_High And &HFF)
         bw.Write(Intrim_Save_Byte)
         '  == Byte Gi_MSX_VRAM_Flg ;  */
         Intrim_Save_Byte = CByte(Gi_MSX_VRAM_Flg)
@@ -625,28 +626,28 @@ Module msxSaveLoad
         '  == long Gi_MIDI_TON_A	/* for MIDI Frequncy */
         gtMoveLngToIntHL(Gi_MIDI_TON_A, GLNG_To_Int_High, GLNG_To_Int_Low)
         ' The MIDI tones are stored at two bytes each, in the order A, B, C, NS, followed by the
-        ' three one-byte volumes.
+        ' three one-byte volumes. A tone of -1 (no note) is stored as FFFFh.
         Intrim_Save_Byte = CByte(GLNG_To_Int_Low)
         bw.Write(Intrim_Save_Byte)
-        Intrim_Save_Byte = CByte(GLNG_To_Int_High)
+        Intrim_Save_Byte = CByte(GLNG_To_Int_High And &HFF)
         bw.Write(Intrim_Save_Byte)
         '  == long Gi_MIDI_TON_B; /* for MIDI Frequncy */
         gtMoveLngToIntHL(Gi_MIDI_TON_B, GLNG_To_Int_High, GLNG_To_Int_Low)
         Intrim_Save_Byte = CByte(GLNG_To_Int_Low)
         bw.Write(Intrim_Save_Byte)
-        Intrim_Save_Byte = CByte(GLNG_To_Int_High)
+        Intrim_Save_Byte = CByte(GLNG_To_Int_High And &HFF)
         bw.Write(Intrim_Save_Byte)
         '  == long Gi_MIDI_TON_C; /* for MIDI Frequncy */
         gtMoveLngToIntHL(Gi_MIDI_TON_C, GLNG_To_Int_High, GLNG_To_Int_Low)
         Intrim_Save_Byte = CByte(GLNG_To_Int_Low)
         bw.Write(Intrim_Save_Byte)
-        Intrim_Save_Byte = CByte(GLNG_To_Int_High)
+        Intrim_Save_Byte = CByte(GLNG_To_Int_High And &HFF)
         bw.Write(Intrim_Save_Byte)
         '  == long Gi_MIDI_TON_NS; /* for MIDI Frequncy */
         gtMoveLngToIntHL(Gi_MIDI_TON_NS, GLNG_To_Int_High, GLNG_To_Int_Low)
         Intrim_Save_Byte = CByte(GLNG_To_Int_Low)
         bw.Write(Intrim_Save_Byte)
-        Intrim_Save_Byte = CByte(GLNG_To_Int_High)
+        Intrim_Save_Byte = CByte(GLNG_To_Int_High And &HFF)
         bw.Write(Intrim_Save_Byte)
         '  == Byte Gi_MIDI_VOL_A; /* for MIDI Frequncy */
         Intrim_Save_Byte = CByte(Gi_MIDI_VOL_A)
@@ -1037,12 +1038,13 @@ Module msxSaveLoad
         Go_MSX_VDT_ST_REG_BX = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
         '  == byte Gi_MSX_SCREEN_MODE Screen Mode */
         Gi_MSX_SCREEN_MODE = br.ReadByte
+        MSX_SCREEN_MODE_SET2()
         '  == Byte Gi_MSX_VRAM_IO  In Out Flg for Write 800000h to 80000Fh */
         Gi_MSX_VRAM_IO = br.ReadByte
         '  == Long Go_MSX_VRAM_ADDRESS Address 000000h to 00FFFFh */
         Intrim_Load_GetBackLow = br.ReadByte
         Intrim_Load_GetBackHigh = br.ReadByte
-        Go_MSX_VRAM_ADDRESS = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
+        Go_MSX_VRAM_ADDRESS = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow)) + (MSX_VDT_REG(14) And 4) * 16384
         '  == Byte Gi_MSX_VRAM_Flg ;  */
         Gi_MSX_VRAM_Flg = br.ReadByte
         '  == Byte MSX_VRAM_ImgOK Bitmat OK Flag */
@@ -1114,21 +1116,22 @@ Module msxSaveLoad
         '  == Byte Gi_MSX_PSG_N_ON_C *  Noize C 0=ON 1=OFF */
         Gi_MSX_PSG_N_ON_C = br.ReadByte
         '  == long Gi_MIDI_TON_A	/* for MIDI Frequncy */
+        ' Each tone is a signed 16-bit value, so FFFFh loads back as -1.
         Intrim_Load_GetBackLow = br.ReadByte
         Intrim_Load_GetBackHigh = br.ReadByte
-        Gi_MIDI_TON_A = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
+        Gi_MIDI_TON_A = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow)) << 16 >> 16
         '  == long Gi_MIDI_TON_B; /* for MIDI Frequncy */
         Intrim_Load_GetBackLow = br.ReadByte
         Intrim_Load_GetBackHigh = br.ReadByte
-        Gi_MIDI_TON_B = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
+        Gi_MIDI_TON_B = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow)) << 16 >> 16
         '  == long Gi_MIDI_TON_C; /* for MIDI Frequncy */
         Intrim_Load_GetBackLow = br.ReadByte
         Intrim_Load_GetBackHigh = br.ReadByte
-        Gi_MIDI_TON_C = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
+        Gi_MIDI_TON_C = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow)) << 16 >> 16
         '  == long Gi_MIDI_TON_NS; /* for MIDI Frequncy */
         Intrim_Load_GetBackLow = br.ReadByte
         Intrim_Load_GetBackHigh = br.ReadByte
-        Gi_MIDI_TON_NS = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow))
+        Gi_MIDI_TON_NS = goGetIntHLToLng((Intrim_Load_GetBackHigh), (Intrim_Load_GetBackLow)) << 16 >> 16
         '  == Byte Gi_MIDI_VOL_A; /* for MIDI Frequncy */
         Gi_MIDI_VOL_A = br.ReadByte
         '  == Byte Gi_MIDI_VOL_B; /* for MIDI Frequncy */

@@ -505,8 +505,6 @@ Module msxVDT_SPRITE
             ' Modes 6 and 7 write each sprite pixel into two consecutive entries of the 512-pixel
             ' buffers, at twice its place.
             If VDT.msxVDT.Gi_MSX_SCREEN_MODE = 6 Or VDT.msxVDT.Gi_MSX_SCREEN_MODE = 7 Then
-                W_Num = 0
-
                 If iLn = 0 Then
 
                     For J = 0 To 49151  '256 * 192 - 1

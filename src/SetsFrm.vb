@@ -90,7 +90,7 @@ Public Class SetsFrm
     Private Sub CasWriteCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CasWriteCmd.Click
         SetEnterCmd.Focus()
         '-------------------------------------------------------------------------------------------------------------
-        Dim files As String = "C:\MSX-" + System.DateTime.Now.ToString("yyyyMMdd") + "-" + System.DateTime.Now.ToString("HHmmss") + ".CAS"
+        Dim files As String = "MSX-" + System.DateTime.Now.ToString("yyyyMMdd") + "-" + System.DateTime.Now.ToString("HHmmss") + ".CAS"
         Dim binWriter As BinaryWriter
 
         Dim i, casStartMemory As Integer, casBasicMemory As Integer, casArrayMemory As Integer, casEndMemory As Integer
@@ -126,7 +126,7 @@ Public Class SetsFrm
     End Sub
 
     Private Sub CasHelpCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CasHelpCmd.Click
-        CasFileTxt.Text = ShowFileOpenDialog()
+        CasFileTxt.Text = ShowFileOpenDialog(CasFileTxt.Text)
         CasFileTxt.Focus()
     End Sub
     Private Sub CasEnterCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CasEnterCmd.Click
@@ -139,7 +139,7 @@ Public Class SetsFrm
         ' The flag is cleared before the name checks, so it is 0 even when nothing gets loaded.
         Gi_MSX_TAPE_Work = 0
         workFiles = gsTrim(CasFileTxt.Text)
-        If (workFiles = "") Then Exit Sub
+        If (workFiles = "") Or Not System.IO.File.Exists(workFiles) Then Exit Sub
 
         ' Only paths containing "MSX-" are loaded, which the names made by CasWriteCmd always
         ' contain; any other path returns here without a message.
@@ -201,7 +201,7 @@ Public Class SetsFrm
     End Sub
 
     Private Sub RomHelpCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RomHelpCmd.Click
-        RomFileTxt.Text = ShowFileOpenDialog()
+        RomFileTxt.Text = ShowFileOpenDialog(RomFileTxt.Text)
         RomFileTxt.Focus()
     End Sub
 
@@ -214,7 +214,7 @@ Public Class SetsFrm
         Dim workFiles As String
         SetEnterCmd.Focus()
         workFiles = gsTrim(RomFileTxt.Text)
-        If (workFiles = "") Then Exit Sub
+        If (workFiles = "") Or Not System.IO.File.Exists(workFiles) Then Exit Sub
         Dim readAsByte As System.IO.BinaryReader
         Dim i, m As Integer, n As String
 
@@ -284,12 +284,12 @@ Public Class SetsFrm
     End Sub
 
     Private Sub DskAHelpCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DskAHelpCmd.Click
-        DskAFileTxt.Text = ShowFileOpenDialog()
+        DskAFileTxt.Text = ShowFileOpenDialog(DskAFileTxt.Text)
         DskAFileTxt.Focus()
     End Sub
 
     Private Sub DskBHelpCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DskBHelpCmd.Click
-        DskBFileTxt.Text = ShowFileOpenDialog()
+        DskBFileTxt.Text = ShowFileOpenDialog(DskBFileTxt.Text)
         DskBFileTxt.Focus()
     End Sub
 
@@ -306,16 +306,13 @@ Public Class SetsFrm
     '------------------------------------------------------------------
     '                 MSX 설정 세팅 관련 SUBRUTINE              
     '------------------------------------------------------------------
-    Private Function ShowFileOpenDialog() As String
+    Private Function ShowFileOpenDialog(ByVal strBuf As String) As String
         Dim dialog As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
-        Dim strBuf As String = ""
         dialog.Title = "열기"
         dialog.FileName = ""
         dialog.Filter = "모든 파일 (*.*)|*.*|CAS 파일|*.CAS|ROM 파일|*.ROM|DISK 파일|*.DSK"
-        ' The result is not checked; on cancel FileName keeps the value set above, so the caller's
-        ' text box receives it.
-        dialog.ShowDialog()
-        strBuf = dialog.FileName
+        ' On cancel the caller's text comes back unchanged.
+        If dialog.ShowDialog() = DialogResult.OK Then strBuf = dialog.FileName
         Return strBuf
     End Function
 

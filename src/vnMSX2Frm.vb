@@ -64,6 +64,9 @@ Public Class vnMSX2Frm
     End Sub
     Private Sub vnMSX2Frm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If Gb_MidiOpened Then Call gt_MSX_Midi_Close()
+        ' As 종료 does: the run loop stops and the process ends, also when the window is closed
+        ' while the loop runs.
+        Gi_MSX_Execute = 0 : End
     End Sub
     Private Sub StartBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartBtn.Click
         Gi_MSX_GotFocus = 0
@@ -80,7 +83,7 @@ Public Class vnMSX2Frm
         ' This holds off interrupt acceptance for the first two loop passes after Start.
         Gi_Z80A_EI_Chk = 2
         ' The emulation runs in this loop on the UI thread. It ends only when Gi_MSX_Execute drops
-        ' to 0, which the Stop or Exit handlers do while DoEvents runs.
+        ' to 0, which the Stop or Exit handlers or closing the window do while DoEvents runs.
         Do
             ' When PC returns to the address saved at interrupt entry, the in-progress flag is
             ' cleared. Zero is excluded because that is the reset value.

@@ -4,8 +4,9 @@
  *  - user32 GetAsyncKeyState: the key state of the X display (XQueryKeymap) for the Windows
  *    virtual-key codes that the keyboard and tape code ask for; 0x8000 while a key is held.
  *  - gdi32 StretchDIBits: draws a 32-bit BI_RGB bitmap onto the Graphics whose handle it gets.
- *    Under Mono, Graphics.GetHdc hands out the libgdiplus Graphics itself; it is released
- *    first, then the bitmap is scaled onto it with libgdiplus.
+ *    Under Mono, Graphics.GetHdc hands out the libgdiplus Graphics itself, locked: it is
+ *    unlocked while the bitmap is scaled onto it with libgdiplus, then locked again for the
+ *    caller's ReleaseHdc.
  *  - winmm midiOut*: a plain MIDI device that writes each short message to standard error.
  */
 #include <stdio.h>
@@ -67,6 +68,7 @@ typedef struct {
     int32_t biCompression, biSizeImage, biXPelsPerMeter, biYPelsPerMeter, biClrUsed, biClrImportant;
 } BITMAPINFOHEADER;
 
+int GdipGetDC(void *graphics, void **hdc);
 int GdipReleaseDC(void *graphics, void *hdc);
 int GdipCreateBitmapFromScan0(int width, int height, int stride, int format, void *scan0, void **bitmap);
 int GdipDrawImageRectRectI(void *graphics, void *image, int dx, int dy, int dw, int dh,
@@ -82,13 +84,12 @@ int StretchDIBits(void *hdc, int xDest, int yDest, int wDest, int hDest, int xSr
                   int wSrc, int hSrc, const uint32_t *bits, const BITMAPINFOHEADER *info,
                   int usage, int rop)
 {
-    void *bitmap = NULL;
+    void *bitmap = NULL, *dc = NULL;
     int width = info->biWidth;
     int height = info->biHeight < 0 ? -info->biHeight : info->biHeight;
     uint32_t *pixels;
     int x, y;
     (void)usage; (void)rop;
-    GdipReleaseDC(hdc, hdc);
     /* libgdiplus draws 32-bit pixels with their alpha byte, which BI_RGB leaves 0: make them
        opaque, and turn a bottom-up bitmap (positive height) top-down. */
     pixels = malloc((size_t)width * height * 4);
@@ -99,10 +100,12 @@ int StretchDIBits(void *hdc, int xDest, int yDest, int wDest, int hDest, int xSr
             pixels[(size_t)y * width + x] = row[x] | 0xFF000000u;
     }
     if (GdipCreateBitmapFromScan0(width, height, width * 4, PixelFormat32bppARGB, pixels, &bitmap) == 0) {
+        GdipReleaseDC(hdc, hdc);
         GdipDrawImageRectRectI(hdc, bitmap, xDest, yDest, wDest, hDest, xSrc, ySrc, wSrc, hSrc,
                                UnitPixel, NULL, NULL, NULL);
         GdipDisposeImage(bitmap);
         GdipFlush(hdc, 0);
+        GdipGetDC(hdc, &dc);
     }
     free(pixels);
     return hSrc;

@@ -71,6 +71,20 @@ Public Module MachineRun
         Next
     End Sub
 
+    ''' <summary>Runs aBody in a new empty current directory, which is deleted afterwards.</summary>
+    Public Sub InTempDirectory(ByVal aBody As Action(Of String))
+        Dim sDir As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "vnmsx2-" & Guid.NewGuid().ToString("N"))
+        System.IO.Directory.CreateDirectory(sDir)
+        Dim sOld As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = sDir
+        Try
+            aBody(sDir)
+        Finally
+            Environment.CurrentDirectory = sOld
+            System.IO.Directory.Delete(sDir, True)
+        End Try
+    End Sub
+
     ''' <summary>The text of the name table of screens 0 and 1, one line per row.</summary>
     Public Function ScreenText() As String
         Dim sb As New System.Text.StringBuilder()

@@ -19,13 +19,10 @@ Public Class StateTests
         PortOut(&H99, &H34, &H52)
         PortOut(&H98, &H11)
 
-        Dim sDir As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "vnmsx2-state-" & Guid.NewGuid().ToString("N"))
-        System.IO.Directory.CreateDirectory(sDir)
-        Dim sOld As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = sDir
-        Try
+        InTempDirectory(Sub(sDir)
             MSL.msxSaveLoad.MsxSaveStatus()
             Dim sFile As String = System.IO.Directory.GetFiles(sDir).Single()
+            Assert.Matches("^MSX-\d{8}-\d{6}\.MSX$", System.IO.Path.GetFileName(sFile))
             Assert.Equal(8913498L, New System.IO.FileInfo(sFile).Length)
 
             StartMachine(1)
@@ -34,9 +31,6 @@ Public Class StateTests
             Assert.Equal(&H15235, Go_MSX_VRAM_ADDRESS)
             Assert.Equal(5, Gi_MSX_SCREEN_MODE)
             Assert.Equal(1, Gi_MSX_Graphic_Page)
-        Finally
-            Environment.CurrentDirectory = sOld
-            System.IO.Directory.Delete(sDir, True)
-        End Try
+        End Sub)
     End Sub
 End Class

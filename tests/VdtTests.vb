@@ -144,6 +144,18 @@ Public Class VdtTests
     End Sub
 
     <Fact>
+    Public Sub HmmmToTheLeftWritesLeftOfDX()
+        Screen5()
+        ' Bytes 2 and 3 of row 0 are the pixels x 4-7; copied leftward from x 7 to x 103.
+        MSX_VRAM(2) = &H23
+        MSX_VRAM(3) = &H45
+        Command(7, 0, 103, 1, 4, 1, 0, &H4, &HD0)
+        Assert.Equal(&H23, MSX_VRAM(128 + 50))
+        Assert.Equal(&H45, MSX_VRAM(128 + 51))
+        Assert.Equal(0, MSX_VRAM(128 + 52))
+    End Sub
+
+    <Fact>
     Public Sub LmmmInScreen6CopiesTheBlockWhole()
         StartMachine(1)
         VdpRegister(1, &H40)

@@ -316,7 +316,7 @@ aaa:
         If Z80A_REG_A <> 0 Then
             Gi_MSX_TAPE_Work = 2
             Gi_MSX_TAPE_Count = 0
-            fsCasFile = "C:\MSX~" & Date.Now.ToString("yyyyMMdd") & "~" & Date.Now.ToString("HHmmss")
+            fsCasFile = "MSX~" & Date.Now.ToString("yyyyMMdd") & "~" & Date.Now.ToString("HHmmss")
         Else
             If Gi_MSX_TAPE_Work <> 2 Then
                 Gi_MSX_TAPE_Work = 0
@@ -333,10 +333,10 @@ aaa:
         If Gi_MSX_TAPE_Work <> 2 Then
             PUT_Z80A_FLAG_C(1)
         Else
-            ' The flag value 1 comes from TAPOOF or STMOTR. Either that or a full buffer ends
-            ' recording.
+            ' The flag value 1 comes from TAPOOF or STMOTR and ends recording. A full buffer only
+            ' refuses the byte, so TAPOOF still writes what was recorded.
             If MSX_PPI_REG_C_CMT = 1 Or Gi_MSX_TAPE_Count > &HFFFF Then
-                Gi_MSX_TAPE_Work = 0
+                If MSX_PPI_REG_C_CMT = 1 Then Gi_MSX_TAPE_Work = 0
                 PUT_Z80A_FLAG_C(1)
             Else
                 MSX_TAPE_Buffer(Gi_MSX_TAPE_Count) = Z80A_REG_A
@@ -380,6 +380,7 @@ aaa:
         For iBun = 0 To &HFFFF
             MSX_TAPE_Buffer(iBun) = 0
         Next
+        If Not System.IO.File.Exists(Gs_CAS_FILE) Then Return bRead
         objFileRead = New System.IO.FileStream(Gs_CAS_FILE, System.IO.FileMode.Open)
         objBinaryRead = New System.IO.BinaryReader(objFileRead)
         iBun = 0
@@ -410,11 +411,11 @@ aaa:
         Dim iLine As Integer
         Dim iWork As Integer
         sTemp = ""
-        ' Only printable ASCII from bytes 10 to 15 of the recording is kept. Example: "AB  "
-        ' becomes fsCasFile & "~AB.CAS".
+        ' Only printable ASCII from bytes 10 to 15 of the recording is kept, less the characters
+        ' that file names refuse. Example: "AB:/  " becomes fsCasFile & "~AB.CAS".
         For iLine = 10 To 15
             iWork = MSX_TAPE_Buffer(iLine)
-            If iWork >= 32 And iWork <= 126 Then
+            If iWork >= 32 And iWork <= 126 And giInStr(1, "\/:*?""<>|", gsChr(iWork)) = 0 Then
                 sTemp += gsChr(iWork)
             End If
         Next

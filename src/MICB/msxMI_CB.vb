@@ -38,10 +38,10 @@ Friend Module msxMI_CB
         '2 byte instructions; it should be same. There are commands with offset though e.g. DDCB
 
         MSX.msxMSX.Gi_Z80A_CLOCK = 8
-        ' Gi_Z80A_CLOCK is set to 8 just above, and no case assigns it again. Every opcode here,
-        ' register form or (HL) form, leaves 8 from this routine. Every value 0 to 255 has a case
-        ' and there is no Case Else. A value outside that range matches nothing: the clock is
-        ' still set, but PC is not advanced.
+        ' The (HL) forms (z = 6) take 15, or 12 for BIT, and no case assigns the clock again.
+        If (_Z80A_OPCODE And 7) = 6 Then MSX.msxMSX.Gi_Z80A_CLOCK = IIf((_Z80A_OPCODE >> 6) = 1, 12, 15)
+        ' Every value 0 to 255 has a case and there is no Case Else. A value outside that range
+        ' matches nothing: the clock is still set, but PC is not advanced.
         Select Case _Z80A_OPCODE
 
             ' Decoding rule for the whole table: opcode = 64 * group + 8 * y + z. Group 0 is

@@ -59,6 +59,7 @@ Public Sub EXEC_Z80A_CODE_ED()
                 ' PC has just been replaced by the popped word. So the return cases pass 0 as the
                 ' first argument and OPLEN_ED - 1 as the second, the reverse of every other case.
                 Z80A.msxZ80A.gt_POP_16(Z80A.msxZ80A.Z80A_REG_PC)
+                INT.msxINT.Gi_Z80A_EI_Chk = 2
                 Z80A.msxZ80A.EXEC_Z80A_ADD_PC(0, OPLEN_ED - 1)
             Case &H46
                 MSX.msxMSX.Gi_Z80A_CLOCK = 8
@@ -99,8 +100,7 @@ Public Sub EXEC_Z80A_CODE_ED()
                 MSX.msxMSX.Gi_Z80A_CLOCK = 14
                 INT.msxINT.gt_RETI()
                 Z80A.msxZ80A.gt_POP_16(Z80A.msxZ80A.Z80A_REG_PC)
-                ' Gi_Z80A_EI_Chk is set to 2 after the pop here and in the &H55, &H5D, &H65 and
-                ' &H6D return cases. The &H45, &H75 and &H7D cases leave it unchanged.
+                ' Gi_Z80A_EI_Chk is set to 2 after the pop here and in every other return case.
                 INT.msxINT.Gi_Z80A_EI_Chk = 2
                 Z80A.msxZ80A.EXEC_Z80A_ADD_PC(0, OPLEN_ED - 1)
             Case &H4E
@@ -282,6 +282,7 @@ Public Sub EXEC_Z80A_CODE_ED()
                 MSX.msxMSX.Gi_Z80A_CLOCK = 14
                 INT.msxINT.gt_RETN()
                 Z80A.msxZ80A.gt_POP_16(Z80A.msxZ80A.Z80A_REG_PC)
+                INT.msxINT.Gi_Z80A_EI_Chk = 2
                 Z80A.msxZ80A.EXEC_Z80A_ADD_PC(0, OPLEN_ED - 1)
             Case &H76
                 MSX.msxMSX.Gi_Z80A_CLOCK = 8
@@ -314,6 +315,7 @@ Public Sub EXEC_Z80A_CODE_ED()
                 MSX.msxMSX.Gi_Z80A_CLOCK = 14
                 INT.msxINT.gt_RETN()
                 Z80A.msxZ80A.gt_POP_16(Z80A.msxZ80A.Z80A_REG_PC)
+                INT.msxINT.Gi_Z80A_EI_Chk = 2
                 Z80A.msxZ80A.EXEC_Z80A_ADD_PC(0, OPLEN_ED - 1)
             Case &H7E
                 MSX.msxMSX.Gi_Z80A_CLOCK = 8

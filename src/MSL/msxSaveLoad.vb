@@ -33,10 +33,10 @@ Module msxSaveLoad
 
         ' === Create File name
         Dim MSX_FileSTName As String
-        ' The name is built from the local date and time to the second, in the root of drive C,
-        ' following the pattern C:\MSX-yyyyMMdd-HHmmss.MSX. Two saves within the same second get
+        ' The name is built from the local date and time to the second, in the current directory,
+        ' following the pattern MSX-yyyyMMdd-HHmmss.MSX. Two saves within the same second get
         ' the same name.
-        MSX_FileSTName = "C:\MSX-" & DateTime.Now.ToString("yyyyMMdd") & "-" & DateTime.Now.ToString("HHmmss") & ".MSX"
+        MSX_FileSTName = "MSX-" & DateTime.Now.ToString("yyyyMMdd") & "-" & DateTime.Now.ToString("HHmmss") & ".MSX"
 
         ' FileMode.Create truncates an existing file of that name, so a second save in the same
         ' second replaces the first. If the path cannot be created, the exception from FileStream

@@ -271,10 +271,10 @@ Namespace VDTCMD
                         mK = mJ
                         If mK < 0 Then mK += 256
                         ' As in HMMC, modes 5 and 7 move one byte per two pixels. The destination
-                        ' byte is taken from DX plus the pixel count mJ0.
+                        ' byte is taken from DX plus the pixel count mJ0 in the DIX direction.
                         If mK0 = 0 Then
                             mJ2 = Gi_D_Table2(mK)
-                            mJ1 = Gi_D_Table2(Go_MSX_VDT_CMD_REG_DX + mJ0)
+                            mJ1 = Gi_D_Table2(Go_MSX_VDT_CMD_REG_DX + mJ0 * mIX)
                             MSX_VRAM(mY1 + mJ1) = MSX_VRAM(mY0 + mJ2)
                             mK0 = 1
                         Else
@@ -307,7 +307,7 @@ Namespace VDTCMD
                         ' Mode 6 copies one whole byte for every fourth pixel.
                         If mK0 = 0 Then
                             mJ2 = Gi_D_Table4(mK)
-                            mJ1 = Gi_D_Table4(Go_MSX_VDT_CMD_REG_DX + mJ0)
+                            mJ1 = Gi_D_Table4(Go_MSX_VDT_CMD_REG_DX + mJ0 * mIX)
                             MSX_VRAM(mY1 + mJ1) = MSX_VRAM(mY0 + mJ2)
                         End If
                         mK0 += 1
@@ -338,7 +338,7 @@ Namespace VDTCMD
                         If mK < 0 Then mK += 512
                         If mK0 = 0 Then
                             mJ2 = Gi_D_Table2(mK)
-                            mJ1 = Gi_D_Table2(Go_MSX_VDT_CMD_REG_DX + mJ0)
+                            mJ1 = Gi_D_Table2(Go_MSX_VDT_CMD_REG_DX + mJ0 * mIX)
                             MSX_VRAM(mY1 + mJ1) = MSX_VRAM(mY0 + mJ2)
                             mK0 = 1
                         Else
@@ -367,7 +367,7 @@ Namespace VDTCMD
                         If mK < 0 Then mK += 256
                         ' Mode 8 copies one byte per pixel, with no sub-byte masking.
                         mJ2 = mK
-                        mJ1 = Go_MSX_VDT_CMD_REG_DX + mJ0
+                        mJ1 = Go_MSX_VDT_CMD_REG_DX + mJ0 * mIX
                         MSX_VRAM(mY1 + mJ1) = MSX_VRAM(mY0 + mJ2)
                         mJ0 += 1
                     Next
@@ -1032,9 +1032,9 @@ Namespace VDTCMD
                 End If
             Else
                 If MSX_VDT_CMD_REG_DIY = 0 Then
-                    Go_MSX_VDT_CMD_REG_DY = goGetLngToLng(Go_MSX_VDT_CMD_REG_DY + Go_MSX_VDT_CMD_REG_Min)
+                    Go_MSX_VDT_CMD_REG_DY = goGetLngToLng(Go_MSX_VDT_CMD_REG_DY + Go_MSX_VDT_CMD_REG_Mjg)
                 Else
-                    Go_MSX_VDT_CMD_REG_DY = goGetLngToLng(Go_MSX_VDT_CMD_REG_DY - Go_MSX_VDT_CMD_REG_Min)
+                    Go_MSX_VDT_CMD_REG_DY = goGetLngToLng(Go_MSX_VDT_CMD_REG_DY - Go_MSX_VDT_CMD_REG_Mjg)
                 End If
             End If
             MSX_VDT_CMD_REG_DY()

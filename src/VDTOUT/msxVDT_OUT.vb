@@ -393,6 +393,8 @@ Module msxVDT_OUT
 
 
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the 80-column text mode with blinking. 2160 cells (80 x 27) are read; cells whose
@@ -608,6 +610,8 @@ Module msxVDT_OUT
         End If
 
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -691,6 +695,8 @@ Module msxVDT_OUT
         End If
         X = StretchDIBits(g.GetHdc, 11, 12, 942, 691, 0, 0, 256, 192, vdtBuffer32, vdtBMPInfo.bmiHeader, DIB_RGB_COLORS, SRCCOPY)
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Draws screen mode 2, and also mode 4 through MSX_SCREEN_4_DISP. Unlike mode 1, each pattern
@@ -785,6 +791,8 @@ Module msxVDT_OUT
         End If
 
         X = StretchDIBits(g.GetHdc, 11, 12, 942, 691, 0, 0, 256, 192, vdtBuffer32, vdtBMPInfo.bmiHeader, DIB_RGB_COLORS, SRCCOPY)
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -849,6 +857,8 @@ Module msxVDT_OUT
         vnMSX2.VDTSPR.msxVDT_SPRITE.MSX_SPRITE_DISP()
         X = StretchDIBits(g.GetHdc, 11, 12, 942, 691, 0, 0, 256, 192, vdtBuffer32, vdtBMPInfo.bmiHeader, DIB_RGB_COLORS, SRCCOPY)
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -988,6 +998,8 @@ Module msxVDT_OUT
         End If
 
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Draws screen mode 6: four 2-bit pixels per byte, highest bits first, and 512 pixels per
@@ -1105,6 +1117,8 @@ Module msxVDT_OUT
         End If
 
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Draws screen mode 7: two 4-bit pixels per byte and 512 pixels per line (256 bytes), in a 64
@@ -1207,6 +1221,8 @@ Module msxVDT_OUT
             X = StretchDIBits(g.GetHdc, 11, 12, 942, 689, 0, 0, 512, 212, vdtBuffer64p, vdtBMPInfo.bmiHeader, DIB_RGB_COLORS, SRCCOPY)
         End If
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Draws screen mode 8: one byte per pixel, with the colour packed in the byte itself, so
@@ -1320,6 +1336,8 @@ Module msxVDT_OUT
             X = StretchDIBits(g.GetHdc, 11, 12, 942, 689, 0, 0, 256, 212, vdtBuffer32p, vdtBMPInfo.bmiHeader, DIB_RGB_COLORS, SRCCOPY)
         End If
 
+        g.ReleaseHdc()
+        g.Dispose()
     End Sub
  End Module
 End Namespace

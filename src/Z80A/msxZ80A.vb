@@ -758,11 +758,11 @@ Namespace Z80A
             ' Reg16=0 and C=1.
             Call PUT_Z80A_FLAG_C(IIf(Reg16 <> oResult, 1, 0))
             ' H is the carry out of bit 11. For example, &H0FFF + &H0001 sets H=1.
-            Call PUT_Z80A_FLAG_H(IIf(((oVal1 And &HFFF) + ((oVal2 + iCf) And &HFFF)) > &HFFF, 1, 0))
+            Call PUT_Z80A_FLAG_H(IIf(((oVal1 And &HFFF) + (oVal2 And &HFFF) + iCf) > &HFFF, 1, 0))
             If iCv = 1 Then
                 ' PV is set when both operands share a sign and the result's sign differs. For
                 ' example, &H7FFF + 1 = &H8000 gives PV=1.
-                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oResult) And ((oVal2 + iCf) Xor oResult) And &H8000)) <> 0, 1, 0))
+                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oResult) And (oVal2 Xor oResult) And &H8000)) <> 0, 1, 0))
                 Call PUT_Z80A_FLAG_S(giGet16Sign(Reg16))
                 Call PUT_Z80A_FLAG_Z(giGet16Zero(Reg16))
             End If
@@ -786,12 +786,12 @@ Namespace Z80A
             oResult = oVal1 - oVal2 - iCf
             Reg16 = goGetLngToLng(oResult)
             Call PUT_Z80A_FLAG_C(IIf(Reg16 <> oResult, 1, 0))
-            Call PUT_Z80A_FLAG_H(IIf((oVal1 And &HFFF) < ((oVal2 + iCf) And &HFFF), 1, 0))
+            Call PUT_Z80A_FLAG_H(IIf((oVal1 And &HFFF) < ((oVal2 And &HFFF) + iCf), 1, 0))
             If iCv = 1 Then
                 ' PV is set when the operands differ in sign and the result's sign differs from
                 ' oVal1. Bit 15 of a negative oResult is still valid here because Integer is two's
                 ' complement.
-                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor (oVal2 + iCf)) And (oVal1 Xor oResult) And &H8000)) <> 0, 1, 0))
+                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oVal2) And (oVal1 Xor oResult) And &H8000)) <> 0, 1, 0))
                 Call PUT_Z80A_FLAG_S(giGet16Sign(Reg16))
                 Call PUT_Z80A_FLAG_Z(giGet16Zero(Reg16))
             End If
@@ -814,8 +814,8 @@ Namespace Z80A
             oResult = iVal1 + iVal2 + iCf
             Reg8 = oResult And &HFF
             Call PUT_Z80A_FLAG_C(IIf(Reg8 <> oResult, 1, 0))
-            Call PUT_Z80A_FLAG_H(IIf(((iVal1 And &HF) + ((iVal2 + iCf) And &HF)) > &HF, 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor oResult) And ((iVal2 + iCf) Xor oResult) And &H80)) <> 0, 1, 0))
+            Call PUT_Z80A_FLAG_H(IIf(((iVal1 And &HF) + (iVal2 And &HF) + iCf) > &HF, 1, 0))
+            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor oResult) And (iVal2 Xor oResult) And &H80)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(Reg8))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(Reg8))
         End Sub
@@ -838,8 +838,8 @@ Namespace Z80A
             oResult = iVal1 - iVal2 - iCf
             Reg8 = giGetIntToInt(oResult)
             Call PUT_Z80A_FLAG_C(IIf(Reg8 <> oResult, 1, 0))
-            Call PUT_Z80A_FLAG_H(IIf((iVal1 And &HF) < ((iVal2 + iCf) And &HF), 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor (iVal2 + iCf)) And (iVal1 Xor oResult) And &H80)) <> 0, 1, 0))
+            Call PUT_Z80A_FLAG_H(IIf((iVal1 And &HF) < ((iVal2 And &HF) + iCf), 1, 0))
+            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor iVal2) And (iVal1 Xor oResult) And &H80)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(Reg8))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(Reg8))
         End Sub
@@ -853,13 +853,13 @@ Namespace Z80A
             Dim oResult, iResult As Integer
 
             Call PUT_Z80A_FLAG_N(1)
-            ' A itself is left unchanged, and only the flags record A minus the value. PV is
-            ' cleared on every compare, and the block compares set it again afterwards.
+            ' A itself is left unchanged, and only the flags record A minus the value. PV is the
+            ' signed overflow, which the block compares replace afterwards.
             oResult = Z80A_REG_A - iVal2
             iResult = giGetIntToInt(oResult)
             Call PUT_Z80A_FLAG_C(IIf(iResult <> oResult, 1, 0))
             Call PUT_Z80A_FLAG_H(IIf((Z80A_REG_A And &HF) < (iVal2 And &HF), 1, 0))
-            Call PUT_Z80A_FLAG_PV(0)
+            Call PUT_Z80A_FLAG_PV(IIf((((Z80A_REG_A Xor iVal2) And (Z80A_REG_A Xor oResult) And &H80)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(iResult))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(iResult))
         End Sub
@@ -1446,12 +1446,14 @@ Namespace Z80A
         ''' </remarks>
         Public Sub gt_CPI()
             Call PUT_Z80A_FLAG_N(1)
+            Dim iC As Integer = GET_Z80A_FLAG_C()
             Call gt_CP(MEM.msxMEM.GET_MSX_MEMORY(GET_Z80A_REG_HL()))
             Call PUT_Z80A_REG_HL(goGetLngToLng(GET_Z80A_REG_HL + 1))
             Call PUT_Z80A_REG_BC(goGetLngToLng(GET_Z80A_REG_BC - 1))
-            ' gt_CP clears PV, so PV is set again here from the decremented BC. For example, BC=1
-            ' becomes 0 and PV=0.
+            ' gt_CP sets PV and C from the compare, so PV is set again here from the decremented
+            ' BC, and C is put back as it was. For example, BC=1 becomes 0 and PV=0.
             Call PUT_Z80A_FLAG_PV(IIf(GET_Z80A_REG_BC > 0, 1, 0))
+            Call PUT_Z80A_FLAG_C(iC)
         End Sub
         ''' <summary>
         ''' Compare 1 Block
@@ -1463,6 +1465,7 @@ Namespace Z80A
         ''' </remarks>
         Public Sub gt_CPIR()
             Call PUT_Z80A_FLAG_N(1)
+            Dim iC As Integer = GET_Z80A_FLAG_C()
             Dim iVal1 As Integer = GET_Z80A_REG_HL()
             Dim iVal2 As Integer = GET_Z80A_REG_BC()
 
@@ -1484,6 +1487,7 @@ Namespace Z80A
             ' PV=1 here means bytes remained when the loop stopped, so Z=1 with PV=1 marks a match
             ' found before the end of the count.
             Call PUT_Z80A_FLAG_PV(IIf(GET_Z80A_REG_BC > 0, 1, 0))
+            Call PUT_Z80A_FLAG_C(iC)
         End Sub
 
         ''' <summary>
@@ -1494,10 +1498,12 @@ Namespace Z80A
         ''' </remarks>
         Public Sub gt_CPD()
             Call PUT_Z80A_FLAG_N(1)
+            Dim iC As Integer = GET_Z80A_FLAG_C()
             Call gt_CP(MEM.msxMEM.GET_MSX_MEMORY(GET_Z80A_REG_HL()))
             Call PUT_Z80A_REG_HL(goGetLngToLng(GET_Z80A_REG_HL - 1))
             Call PUT_Z80A_REG_BC(goGetLngToLng(GET_Z80A_REG_BC - 1))
             Call PUT_Z80A_FLAG_PV(IIf(GET_Z80A_REG_BC > 0, 1, 0))
+            Call PUT_Z80A_FLAG_C(iC)
         End Sub
 
         ''' <summary>
@@ -1510,6 +1516,7 @@ Namespace Z80A
         ''' </remarks>
         Public Sub gt_CPDR()
             Call PUT_Z80A_FLAG_N(1)
+            Dim iC As Integer = GET_Z80A_FLAG_C()
             Dim iVal1 As Integer = GET_Z80A_REG_HL()
             Dim iVal2 As Integer = GET_Z80A_REG_BC()
 
@@ -1527,6 +1534,7 @@ Namespace Z80A
             Call PUT_Z80A_REG_BC(iVal2)
 
             Call PUT_Z80A_FLAG_PV(IIf(GET_Z80A_REG_BC > 0, 1, 0))
+            Call PUT_Z80A_FLAG_C(iC)
         End Sub
 
 #End Region

@@ -16,6 +16,13 @@ Public Module MachineRun
         MSX_INIT()
     End Sub
 
+    ''' <summary>An MSX2 started and switched to screen 5 with the display on.</summary>
+    Public Sub Screen5()
+        StartMachine(1)
+        VdpRegister(1, &H40)
+        VdpRegister(0, &H6)
+    End Sub
+
     Public Sub PortOut(ByVal iPort As Integer, ParamArray iValues() As Integer)
         For Each iVal As Integer In iValues
             IO.msxIO.PUT_MSX_PORT(iPort, iVal)

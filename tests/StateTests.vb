@@ -5,10 +5,8 @@ Imports vnMSX2.PSG.msxPSG
 Public Class StateTests
     <Fact>
     Public Sub SaveThenLoadGivesBackTheState()
-        StartMachine(1)
         ' Screen 5 showing page 1.
-        VdpRegister(1, &H40)
-        VdpRegister(0, &H6)
+        Screen5()
         VdpRegister(2, &H3F)
         ' A zero period on PSG channel B: no note.
         PortOut(&HA0, 2) : PortOut(&HA1, 0)

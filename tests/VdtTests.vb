@@ -61,12 +61,6 @@ Public Class VdtTests
                 iNX And &HFF, iNX >> 8, iNY And &HFF, iNY >> 8, iClr, iArg, iCmd)
     End Sub
 
-    Private Sub Screen5()
-        StartMachine(1)
-        VdpRegister(1, &H40)
-        VdpRegister(0, &H6)
-    End Sub
-
     <Fact>
     Public Sub LmmvFillsTheRectangleAndMovesDY()
         Screen5()

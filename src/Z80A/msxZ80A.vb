@@ -96,8 +96,8 @@ Namespace Z80A
 
 #Region "Z80A Flag"
         ''' <summary>
-        ''' C_Flag is 256, the bit just above an 8-bit result, and giGetIdx8 subtracts it. S_Flag
-        ''' and H_Flag are bits 7 and 4 of F.
+        ''' C_Flag is 256, the bit just above an 8-bit result. S_Flag and H_Flag are bits 7 and 4
+        ''' of F; S_Flag16 and H_Flag16 are the same bits of a 16-bit result's high byte.
         ''' </summary>
         Public Const C_Flag = &H100
         Public Const S_Flag16 = &H8000
@@ -362,7 +362,7 @@ Namespace Z80A
             If iVal = 0 Then
                 Z80A_REG_F = Z80A_REG_F And &H7F
             Else
-                Z80A_REG_F = Z80A_REG_F Or &H80
+                Z80A_REG_F = Z80A_REG_F Or S_Flag
             End If
         End Sub
         ''' <summary>
@@ -399,7 +399,7 @@ Namespace Z80A
             If iVal = 0 Then
                 Z80A_REG_F = Z80A_REG_F And &HEF
             Else
-                Z80A_REG_F = Z80A_REG_F Or &H10
+                Z80A_REG_F = Z80A_REG_F Or H_Flag
             End If
         End Sub
         ''' <summary>
@@ -462,7 +462,7 @@ Namespace Z80A
             ' A byte from 0 to 255 becomes a signed displacement. For example, &HFE gives -2 and
             ' &H7F stays 127.
             If iVal > &H7F Then
-                Return iVal - C_Flag
+                Return iVal - &H100
             Else
                 Return iVal
             End If
@@ -762,7 +762,7 @@ Namespace Z80A
             If iCv = 1 Then
                 ' PV is set when both operands share a sign and the result's sign differs. For
                 ' example, &H7FFF + 1 = &H8000 gives PV=1.
-                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oResult) And (oVal2 Xor oResult) And &H8000)) <> 0, 1, 0))
+                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oResult) And (oVal2 Xor oResult) And S_Flag16)) <> 0, 1, 0))
                 Call PUT_Z80A_FLAG_S(giGet16Sign(Reg16))
                 Call PUT_Z80A_FLAG_Z(giGet16Zero(Reg16))
             End If
@@ -791,7 +791,7 @@ Namespace Z80A
                 ' PV is set when the operands differ in sign and the result's sign differs from
                 ' oVal1. Bit 15 of a negative oResult is still valid here because Integer is two's
                 ' complement.
-                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oVal2) And (oVal1 Xor oResult) And &H8000)) <> 0, 1, 0))
+                Call PUT_Z80A_FLAG_PV(IIf((((oVal1 Xor oVal2) And (oVal1 Xor oResult) And S_Flag16)) <> 0, 1, 0))
                 Call PUT_Z80A_FLAG_S(giGet16Sign(Reg16))
                 Call PUT_Z80A_FLAG_Z(giGet16Zero(Reg16))
             End If
@@ -815,7 +815,7 @@ Namespace Z80A
             Reg8 = oResult And &HFF
             Call PUT_Z80A_FLAG_C(IIf(Reg8 <> oResult, 1, 0))
             Call PUT_Z80A_FLAG_H(IIf(((iVal1 And &HF) + (iVal2 And &HF) + iCf) > &HF, 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor oResult) And (iVal2 Xor oResult) And &H80)) <> 0, 1, 0))
+            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor oResult) And (iVal2 Xor oResult) And S_Flag)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(Reg8))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(Reg8))
         End Sub
@@ -839,7 +839,7 @@ Namespace Z80A
             Reg8 = giGetIntToInt(oResult)
             Call PUT_Z80A_FLAG_C(IIf(Reg8 <> oResult, 1, 0))
             Call PUT_Z80A_FLAG_H(IIf((iVal1 And &HF) < ((iVal2 And &HF) + iCf), 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor iVal2) And (iVal1 Xor oResult) And &H80)) <> 0, 1, 0))
+            Call PUT_Z80A_FLAG_PV(IIf((((iVal1 Xor iVal2) And (iVal1 Xor oResult) And S_Flag)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(Reg8))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(Reg8))
         End Sub
@@ -859,7 +859,7 @@ Namespace Z80A
             iResult = giGetIntToInt(oResult)
             Call PUT_Z80A_FLAG_C(IIf(iResult <> oResult, 1, 0))
             Call PUT_Z80A_FLAG_H(IIf((Z80A_REG_A And &HF) < (iVal2 And &HF), 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((Z80A_REG_A Xor iVal2) And (Z80A_REG_A Xor oResult) And &H80)) <> 0, 1, 0))
+            Call PUT_Z80A_FLAG_PV(IIf((((Z80A_REG_A Xor iVal2) And (Z80A_REG_A Xor oResult) And S_Flag)) <> 0, 1, 0))
             Call PUT_Z80A_FLAG_S(giGet8Sign(iResult))
             Call PUT_Z80A_FLAG_Z(giGet8Zero(iResult))
         End Sub

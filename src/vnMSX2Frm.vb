@@ -125,14 +125,13 @@ Public Class vnMSX2Frm
                     Gi_MSX_Timer_60_INT = 0
                     ' The VDP's F flag goes with the interrupt: the BIOS handler reads it from S#0.
                     MSX_VDT_ST_REG_FF = 1
-                    Dim z80a_nop2 As Integer = 1
                     ' The return address is pushed and execution jumps to the mode 1 vector at
                     ' &H38.
                     Go_MSX_InterruptBack = Z80A_REG_PC
                     Call gt_PUSH_16(Z80A_REG_PC)
                     Z80A_REG_PC = &H38
                     Gi_Z80A_CLOCK = 11
-                    Call EXEC_Z80A_ADD_PC(0, z80a_nop2)
+                    Call EXEC_Z80A_ADD_PC(0, 1)
                     If Gi_MSX_Execute = 0 Then Exit Do
                     MSX_REG_DISPLAY() : Application.DoEvents()
                     If Gi_MSX_Auto_Speed = 1 Then Call MSX_AUTO_SPEED()
@@ -278,13 +277,12 @@ Public Class vnMSX2Frm
         MSX_SCREEN_DISP()
     End Sub
     Private Function ShowFileOpenDialog() As String
-        Dim dlg As OpenFileDialog : dlg = New OpenFileDialog() : Dim Sfn As String : Sfn = ""
+        Dim dlg As OpenFileDialog : dlg = New OpenFileDialog()
         dlg.Title = "열기"
         dlg.FileName = ""
         dlg.Filter = "모든 파일 (*.*)|*.*|MSX 파일|*.MSX"
         dlg.ShowDialog()
-        Sfn = dlg.FileName
-        ShowFileOpenDialog = Sfn
+        ShowFileOpenDialog = dlg.FileName
     End Function
     Private Sub READ_MSX_SETTING()
         Gi_MSX2_Sets = giGetRegistry("MSX_Machine")

@@ -5,24 +5,15 @@ Module basFunction
     ''' text gives 0. A result outside Integer range throws instead of clamping.
     ''' </summary>
     Function giVal(ByVal V As String) As Integer
-        Dim a As Integer
-        a = Val(V)
-
-        giVal = a
+        giVal = Val(V)
     End Function
     Function giInt(ByVal V As String) As Integer
-        Dim a As Integer
-
         ' Unlike giVal, non-numeric text throws here rather than returning 0, and fractions round
         ' down, so "-1.5" gives -2.
-        a = Conversion.Int(V)
-        giInt = a
+        giInt = Conversion.Int(V)
     End Function
     Function goInt(ByVal V As String) As Integer
-        Dim a As Integer
-
-        a = Conversion.Int(V)
-        goInt = a
+        goInt = Conversion.Int(V)
     End Function
     Function gsCStr(ByVal V As Integer, ByVal iSize As Integer) As String
         Dim A As String
@@ -44,29 +35,17 @@ Module basFunction
     End Function
 
     Function gsChr(ByVal V As Integer) As Char
-        Dim A As Char
-
-        A = Chr(V)
-        gsChr = A
+        gsChr = Chr(V)
     End Function
 
     Function giLen(ByVal S As String) As Integer
-        Dim a As Integer
-
-        a = Len(S)
-        giLen = a
+        giLen = Len(S)
     End Function
     Function gsLeft(ByVal S As String, ByVal iLn As Integer) As String
-        Dim a As String
-
-        a = Left(S, iLn)
-        gsLeft = a
+        gsLeft = Left(S, iLn)
     End Function
     Function gsRight(ByVal S As String, ByVal iLn As Integer) As String
-        Dim a As String
-
-        a = Right(S, iLn)
-        gsRight = a
+        gsRight = Right(S, iLn)
     End Function
     Function gsMid(ByVal S As String, ByVal iSt As Integer, ByVal iLn As Integer) As String
         Dim a As String
@@ -79,30 +58,18 @@ Module basFunction
         gsMid = a
     End Function
     Function gsTrim(ByVal S As String) As String
-        Dim a As String
-
-        a = Trim(S)
-        gsTrim = a
+        gsTrim = Trim(S)
     End Function
     Function gsUpper(ByVal S As String) As String
-        Dim a As String
-
-        a = UCase(S)
-
-        gsUpper = a
+        gsUpper = UCase(S)
     End Function
     Function gsDelete(ByVal S As String) As String
-        Dim A As String
-        A = Replace(S, "'", "`")
-        gsDelete = A
+        gsDelete = Replace(S, "'", "`")
     End Function
     Function giInStr(ByVal P As Integer, ByVal S1 As String, ByVal S2 As String) As Integer
-        Dim a As Integer
-
         ' The search starts at 1-based position P, ignores case, and returns 0 when S2 is not
         ' found.
-        a = InStr(P, S1, S2, CompareMethod.Text)
-        giInStr = a
+        giInStr = InStr(P, S1, S2, CompareMethod.Text)
     End Function
     Function gsHex(ByVal V As Integer, ByVal iSize As Integer) As String
         Dim A As String
@@ -156,10 +123,8 @@ Module basFunction
         gsBin = R
     End Function
     Function giHex8ToInt(ByVal S As String) As Integer
-        Dim a As Integer
         ' The "&H" prefix makes Val read hexadecimal, so "FF" gives 255.
-        a = giVal("&H" & S)
-        giHex8ToInt = a
+        giHex8ToInt = giVal("&H" & S)
     End Function
 
     Sub gtSwap16(ByRef A As Integer, ByRef B As Integer)

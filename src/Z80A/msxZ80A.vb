@@ -850,18 +850,11 @@ Namespace Z80A
         ''' <param name="iVal2">Val</param>
         ''' <remarks></remarks>
         Public Sub gt_CP(ByVal iVal2 As Integer)
-            Dim oResult, iResult As Integer
+            Dim iResult As Integer
 
-            Call PUT_Z80A_FLAG_N(1)
-            ' A itself is left unchanged, and only the flags record A minus the value. PV is the
-            ' signed overflow, which the block compares replace afterwards.
-            oResult = Z80A_REG_A - iVal2
-            iResult = giGetIntToInt(oResult)
-            Call PUT_Z80A_FLAG_C(IIf(iResult <> oResult, 1, 0))
-            Call PUT_Z80A_FLAG_H(IIf((Z80A_REG_A And &HF) < (iVal2 And &HF), 1, 0))
-            Call PUT_Z80A_FLAG_PV(IIf((((Z80A_REG_A Xor iVal2) And (Z80A_REG_A Xor oResult) And S_Flag)) <> 0, 1, 0))
-            Call PUT_Z80A_FLAG_S(giGet8Sign(iResult))
-            Call PUT_Z80A_FLAG_Z(giGet8Zero(iResult))
+            ' A itself is left unchanged, and only the flags record A minus the value, as SUB sets
+            ' them. PV is the signed overflow, which the block compares replace afterwards.
+            Call gt_SUB_8TO8(Z80A_REG_A, iVal2, iResult)
         End Sub
         ''' <summary>
         ''' 8bit Registerの AND 演算を行い、Aに結果代入を行う
